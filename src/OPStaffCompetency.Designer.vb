@@ -242,7 +242,6 @@ Partial Class OPStaffCompetency
         '
         Me.bsSkills.DataMember = "cCompetencyTypeList"
         Me.bsSkills.DataSource = GetType(TALMEBEX.OperationController.Interface.BusinessEntities.cStaffSetupDatasetEntity)
-        Me.bsSkills.Sort = "StaffTypeCd"
         '
         'colLevel
         '

@@ -113,9 +113,12 @@ Public Sub BindData() Implements IStaffCompetencyTracking.BindData
     ' three sources are assigned.
     _dataBind = False
     LoadUsers()
-    bsStaffCompetencyTracking.DataSource = _presenter.Data
-    bsLevel.DataSource = _presenter.Level
+    ' Mono drops a DataMember given with a Type data source, so the sources take the lists themselves.
+    bsStaffCompetencyTracking.DataSource = _presenter.Data.cFilteredStaffCompetencyList
+    bsLevel.DataSource = _presenter.Level.cCodeList
     bsSkills.DataSource = _presenter.competencyType
+    ' Mono's BindingSource refuses a sort before its list is set, so the designer's sort is set here.
+    bsSkills.Sort = "StaffTypeCd"
     _dataBind = True
     FilterValues()
     readOnlyExistingItems()
@@ -127,7 +130,7 @@ Public Sub SetFocus() Implements IStaffCompetencyTracking.SetFocus
 End Sub
 
 Public Sub refreshBindData() Implements IStaffCompetencyTracking.refreshBindData
-    bsStaffCompetencyTracking.DataSource = _presenter.Data
+    bsStaffCompetencyTracking.DataSource = _presenter.Data.cFilteredStaffCompetencyList
     FilterValues()
     readOnlyExistingItems()
 End Sub
@@ -219,7 +222,9 @@ Private Sub bsStaffCompetencyTracking_ListChanged(ByVal sender As Object, ByVal 
 End Sub
 
 Private Sub bsStaffCompetencyTracking_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsStaffCompetencyTracking.PositionChanged
-    If Not Me.bsStaffCompetencyTracking.Current Is Nothing Then
+    ' Mono's currency manager reports a new, filled list at position -1 before it moves to the
+    ' first row, and Current throws there.
+    If Me.bsStaffCompetencyTracking.Position >= 0 AndAlso Not Me.bsStaffCompetencyTracking.Current Is Nothing Then
         Dim rowStaffType As String = _presenter.Item(Me.cboUserId.SelectedValue)
         Dim myCurrentStaffCompetency As cStaffCompetency = CType(Me.bsStaffCompetencyTracking.Current, cStaffCompetency)
         btnRemoveRow.Enabled = myCurrentStaffCompetency.StaffType = rowStaffType
@@ -356,7 +361,7 @@ Private Sub grdCompetencyTracking_EditingControlShowing(ByVal sender As Object, 
             ' instead.
             Case 2
                 Dim currentCode As cCode = CType(cmbo.SelectedItem, cCode)
-                Me.bsLevel.DataSource = _presenter.LevelActive
+                Me.bsLevel.DataSource = _presenter.LevelActive.cCodeList
                 If currentCode.Status <> "D" Then
                     cmbo.SelectedItem = currentCode
                 Else

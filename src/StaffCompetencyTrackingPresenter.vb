@@ -68,7 +68,7 @@ Public Class StaffCompetencyTrackingPresenter
     ''' <summary>
     ''' Returns an empty string for Guid.Empty or when the person has no StaffTypeCd.
     ''' </summary>
-    Default Public ReadOnly Property StaffType(ByVal stfpID As System.Guid) As String
+    Default Public ReadOnly Property Item(ByVal stfpID As System.Guid) As String
         Get
             Dim sRtn As String = String.Empty
             If stfpID <> Guid.Empty Then

@@ -1,0 +1,80 @@
+Namespace Control
+
+    ''' <summary>The kind of value an input control takes.</summary>
+    Public Enum AcceptedType
+        StringValue
+        IntegerValue
+    End Enum
+
+    ''' <summary>The program's combo box, with the settings its designer sets.</summary>
+    Public Class WICComboBox
+        Inherits ComboBox
+
+        Public Property AllowNull As Boolean
+        Public Property MyActiveList As Object
+        Public Property MyList As Object
+        Public Property [ReadOnly] As Boolean
+        Public Property Type As AcceptedType
+    End Class
+
+    ''' <summary>
+    ''' The program's grid. RowValid is False while the row being edited breaks its rules;
+    ''' RowEditing is the index of the row whose edit began last, or -1.
+    ''' </summary>
+    Public Class WICDataGridView
+        Inherits DataGridView
+
+        Public Property AddRowButton As Button
+        Public Property RemoveRowButton As Button
+        Public Property RowValid As Boolean = True
+        Public Property RowEditing As Integer = -1
+
+        Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
+            RowEditing = e.RowIndex
+            MyBase.OnCellBeginEdit(e)
+        End Sub
+
+        Public Sub SetGridStyle()
+            ColumnHeadersDefaultCellStyle.Font = New Font(ColumnHeadersDefaultCellStyle.Font, FontStyle.Bold)
+            BorderStyle = Windows.Forms.BorderStyle.FixedSingle
+        End Sub
+    End Class
+
+    ''' <summary>Input rules for controls: whole numbers only, with or without a sign, up to a length.</summary>
+    Public Class WICExtender
+        Inherits Component
+
+        Private ReadOnly _canBeNegative As New Dictionary(Of Windows.Forms.Control, Boolean)
+        Private ReadOnly _integerLength As New Dictionary(Of Windows.Forms.Control, Byte)
+
+        ''' <summary>A required field's label is marked with an asterisk.</summary>
+        Public Sub SetRequired(ByVal control As Windows.Forms.Control, ByVal required As Boolean)
+            If required Then control.Text &= " *"
+        End Sub
+
+        Public Sub SetCanBeNegative(ByVal control As Windows.Forms.Control, ByVal canBeNegative As Boolean)
+            _canBeNegative(control) = canBeNegative
+        End Sub
+
+        ''' <summary>The most digits a whole number may have; 0 for no limit.</summary>
+        Public Sub SetIntegerLength(ByVal control As Windows.Forms.Control, ByVal length As Byte)
+            _integerLength(control) = length
+        End Sub
+
+        Public Sub SetValueType(ByVal control As Windows.Forms.Control, ByVal valueType As AcceptedType)
+            RemoveHandler control.KeyPress, AddressOf IntegerKeyPress
+            If valueType = AcceptedType.IntegerValue Then AddHandler control.KeyPress, AddressOf IntegerKeyPress
+        End Sub
+
+        Private Sub IntegerKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+            Dim box As TextBoxBase = CType(sender, TextBoxBase)
+            Dim length As Byte = 0
+            Dim canBeNegative As Boolean = False
+            _integerLength.TryGetValue(box, length)
+            _canBeNegative.TryGetValue(box, canBeNegative)
+            Dim digit As Boolean = Char.IsDigit(e.KeyChar) AndAlso (length = 0 OrElse box.Text.Length - box.SelectionLength < length)
+            e.Handled = Not (Char.IsControl(e.KeyChar) OrElse digit OrElse (e.KeyChar = "-"c AndAlso canBeNegative AndAlso box.SelectionStart = 0))
+        End Sub
+    End Class
+
+End Namespace

@@ -1,8 +1,13 @@
+Imports System.IO
+Imports System.Reflection
+Imports Microsoft.Practices.CompositeUI.EventBroker
+Imports TALMEBEX.Infrastructure.Control
+Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.Shell
 Imports TALMEBEX.Services
 Imports TALMEBEX.Staff
 
-''' <summary>Starts the program as its Main does and finds what the user sees.</summary>
+''' <summary>Starts the program as its Main does, and finds and answers what the user sees.</summary>
 Public Module Harness
 
     Public Function StartShell(ByVal userID As String) As ShellForm
@@ -23,4 +28,58 @@ Public Module Harness
         Return CType(view.Controls.Find(name, True).Single(), T)
     End Function
 
+    Public Function Grid(ByVal view As Control) As WICDataGridView
+        Return Find(Of WICDataGridView)(view, "grdCompetencyTracking")
+    End Function
+
+    ''' <summary>The rows the grid shows, as "Staff Type|Skill|Level".</summary>
+    Public Function Rows(ByVal view As Control) As String()
+        Return Grid(view).Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Format("{0}|{1}|{2}", r.Cells(0).Value, r.Cells(1).Value, r.Cells(2).Value)).ToArray()
+    End Function
+
+    ''' <summary>Runs action, answering the message box it shows with answer; returns "caption: text", or Nothing when none was shown.</summary>
+    Public Function Answer(ByVal answerWith As DialogResult, ByVal action As Action) As String
+        Dim shown As String = Nothing
+        Dim timer As New Timer With {.Interval = 20}
+        AddHandler timer.Tick,
+            Sub()
+                Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+                If box Is Nothing Then Return
+                timer.Stop()
+                shown = box.Text & ": " & CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+                box.DialogResult = answerWith
+            End Sub
+        timer.Start()
+        Try
+            action()
+            Application.DoEvents()
+        Finally
+            timer.Dispose()
+        End Try
+        Return shown
+    End Function
+
+    ''' <summary>What action writes to standard output.</summary>
+    Public Function Printed(ByVal action As Action) As String
+        Dim original As TextWriter = Console.Out
+        Dim output As New StringWriter()
+        Console.SetOut(output)
+        Try
+            action()
+        Finally
+            Console.SetOut(original)
+        End Try
+        Return output.ToString()
+    End Function
+
 End Module
+
+''' <summary>Records the status messages published while it is an item of the shell's work item.</summary>
+Public Class StatusRecorder
+    Public ReadOnly Messages As New List(Of String)
+
+    <EventSubscription("StatusUpdate")>
+    Public Sub OnStatusUpdate(ByVal sender As Object, ByVal e As EventArgs(Of String))
+        Messages.Add(e.Data)
+    End Sub
+End Class

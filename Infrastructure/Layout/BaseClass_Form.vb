@@ -12,7 +12,9 @@ Namespace Layout
         Protected lblModifiedUser As New Label With {.AutoSize = True, .Location = New Point(107, 465)}
         Private ReadOnly lblHeader As New Label With {.AutoSize = True, .Location = New Point(10, 10), .Font = New Font("Tahoma", 12.0!, FontStyle.Bold)}
 
+        ''' <summary>A view is shown inside a workspace, so it has no frame of its own.</summary>
         Public Sub New()
+            FormBorderStyle = Windows.Forms.FormBorderStyle.None
             Controls.AddRange(New Windows.Forms.Control() {lblHeader, txtFocus, lblmodifiedDate, lblModifiedUser})
         End Sub
 

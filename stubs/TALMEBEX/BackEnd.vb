@@ -260,13 +260,13 @@ End Namespace
 
 Namespace SecurityController.Services
 
-    ''' <summary>Answers from the signed-in user's Permission entries in the data file.</summary>
+    ''' <summary>Answers from the signed-in user's Permission entries in the data file; no entry, no rights.</summary>
     Public Class SecurityService
         Implements ISecurityService
 
         Public Function GetUnitPermission(ByVal systemCd As String, ByVal viewName As String, ByVal laID As Guid, ByVal clinicID As Guid) As IUnitAccess Implements ISecurityService.GetUnitPermission
             Dim permission As XElement = BackEnd.SignedInUser.Elements("Permission").FirstOrDefault(Function(p) p.@System = systemCd AndAlso p.@View = viewName)
-            Return If(permission Is Nothing, Nothing, BackEnd.Read(Of UnitAccess)(permission))
+            Return If(permission Is Nothing, New UnitAccess(), BackEnd.Read(Of UnitAccess)(permission))
         End Function
 
     End Class

@@ -108,7 +108,7 @@ End Namespace
 
 Namespace SecurityController.Interface.Services
     Public Interface ISecurityService
-        ''' <summary>The user's rights on a view of a system, or Nothing when the user has none.</summary>
+        ''' <summary>The user's rights on a view of a system.</summary>
         Function GetUnitPermission(ByVal systemCd As String, ByVal viewName As String, ByVal laID As Guid, ByVal clinicID As Guid) As IUnitAccess
     End Interface
 End Namespace

@@ -46,8 +46,8 @@ Namespace Control
             Return New DateTimeOffset(Date.ParseExact(CStr(formattedValue), Format, CultureInfo.InvariantCulture))
         End Function
 
+        ''' <summary>Sets up the grid's picker; the text box cell's own set-up is left out, as Mono's would replace the picker.</summary>
         Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
             Dim picker As WICDateTimePicker = CType(DataGridView.EditingControl, WICDateTimePicker)
             picker.Format = DateTimePickerFormat.Custom
             picker.CustomFormat = Format

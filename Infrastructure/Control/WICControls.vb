@@ -29,6 +29,68 @@ Namespace Control
         Public Property RowValid As Boolean = True
         Public Property RowEditing As Integer = -1
 
+        Private _binding As BindingSource
+        Private _adding As Boolean
+
+        ''' <summary>
+        ''' A row added through the grid's binding source becomes the current row, as in .NET;
+        ''' Mono's BindingSource.AddNew leaves the current row where it was.
+        ''' </summary>
+        Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
+            If _binding IsNot Nothing Then
+                RemoveHandler _binding.AddingNew, AddressOf OnAddingNew
+                RemoveHandler _binding.ListChanged, AddressOf OnBindingListChanged
+            End If
+            _binding = TryCast(DataSource, BindingSource)
+            If _binding IsNot Nothing Then
+                AddHandler _binding.AddingNew, AddressOf OnAddingNew
+                AddHandler _binding.ListChanged, AddressOf OnBindingListChanged
+            End If
+            MyBase.OnDataSourceChanged(e)
+        End Sub
+
+        Private Sub OnAddingNew(ByVal sender As Object, ByVal e As AddingNewEventArgs)
+            _adding = True
+        End Sub
+
+        Private Sub OnBindingListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+            If _adding AndAlso e.ListChangedType = ListChangedType.ItemAdded Then
+                _adding = False
+                CurrentCell = Me(If(CurrentCell Is Nothing, 0, CurrentCell.ColumnIndex), e.NewIndex)
+            End If
+        End Sub
+
+        ''' <summary>A combo cell shows the display text of the item whose value it holds, as in .NET; Mono's shows the value.</summary>
+        Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
+            Dim column As DataGridViewComboBoxColumn = TryCast(Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+            Dim item As Object = If(column Is Nothing, Nothing, FindItem(column, column.ValueMember, e.Value))
+            If item IsNot Nothing Then
+                e.Value = MemberValue(item, column.DisplayMember)
+                e.FormattingApplied = True
+            End If
+            MyBase.OnCellFormatting(e)
+        End Sub
+
+        ''' <summary>A combo cell takes the value of the item picked, as in .NET; Mono's takes its display text.</summary>
+        Protected Overrides Sub OnCellValueChanged(ByVal e As DataGridViewCellEventArgs)
+            Dim column As DataGridViewComboBoxColumn = TryCast(Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+            If column IsNot Nothing AndAlso e.RowIndex >= 0 Then
+                Dim cell As DataGridViewCell = Me(e.ColumnIndex, e.RowIndex)
+                Dim item As Object = FindItem(column, column.DisplayMember, cell.Value)
+                If item IsNot Nothing AndAlso FindItem(column, column.ValueMember, cell.Value) Is Nothing Then cell.Value = MemberValue(item, column.ValueMember)
+            End If
+            MyBase.OnCellValueChanged(e)
+        End Sub
+
+        Private Shared Function FindItem(ByVal column As DataGridViewComboBoxColumn, ByVal member As String, ByVal value As Object) As Object
+            If column.DataSource Is Nothing OrElse value Is Nothing Then Return Nothing
+            Return CType(column.DataSource, IEnumerable).Cast(Of Object)().FirstOrDefault(Function(item) Equals(MemberValue(item, member), value))
+        End Function
+
+        Private Shared Function MemberValue(ByVal item As Object, ByVal member As String) As Object
+            Return TypeDescriptor.GetProperties(item).Find(member, True).GetValue(item)
+        End Function
+
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
             RowEditing = e.RowIndex
             MyBase.OnCellBeginEdit(e)

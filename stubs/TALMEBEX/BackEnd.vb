@@ -186,6 +186,8 @@ Namespace CodeController.Services
     Public Class CodeService
         Implements ICodeService
 
+        Private ReadOnly _codes As New Dictionary(Of Integer, List(Of cCode))
+
         Public Function GetCodeDescription(ByVal codeTypeID As Integer, ByVal code As String) As String Implements ICodeService.GetCodeDescription
             Return GetCodeList(codeTypeID, False).cCodeList.FirstOrDefault(Function(c) c.AssignedCd = code)?.LongDc
         End Function
@@ -194,12 +196,18 @@ Namespace CodeController.Services
             Return GetCodeList(codeTypeID, includeBlank, False)
         End Function
 
-        ''' <summary>The codes of a code type; a blank code first with includeBlank, inactive ("D") ones left out with activeOnly.</summary>
+        ''' <summary>
+        ''' The codes of a code type, read once: every list holds the same code objects. A blank code
+        ''' comes first with includeBlank; inactive ("D") codes are left out with activeOnly.
+        ''' </summary>
         Public Function GetCodeList(ByVal codeTypeID As Integer, ByVal includeBlank As Boolean, ByVal activeOnly As Boolean) As cCodeType Implements ICodeService.GetCodeList
+            If Not _codes.ContainsKey(codeTypeID) Then
+                _codes(codeTypeID) = New List(Of cCode) From {New cCode With {.AssignedCd = String.Empty, .LongDc = String.Empty, .Status = "A"}}
+                _codes(codeTypeID).AddRange(BackEnd.Data.Elements("CodeType").First(Function(t) t.@ID = codeTypeID.ToString()).Elements("Code").Select(Function(c) BackEnd.Read(Of cCode)(c)))
+            End If
             Dim codeType As New cCodeType With {.ID = codeTypeID}
-            If includeBlank Then codeType.cCodeList.Add(New cCode With {.AssignedCd = String.Empty, .LongDc = String.Empty, .Status = "A"})
-            For Each code As XElement In BackEnd.Data.Elements("CodeType").First(Function(t) t.@ID = codeTypeID.ToString()).Elements("Code")
-                If Not activeOnly OrElse code.@Status <> "D" Then codeType.cCodeList.Add(BackEnd.Read(Of cCode)(code))
+            For Each code As cCode In _codes(codeTypeID).Skip(If(includeBlank, 0, 1))
+                If Not activeOnly OrElse code.Status <> "D" Then codeType.cCodeList.Add(code)
             Next
             Return codeType
         End Function

@@ -89,7 +89,7 @@ End Namespace
 Namespace OperationController.Interface.BusinessEntities
     Public Class cCompetencyType
         Public Property ID As Guid
-        Public Property Title As String
+        Public Property Title As String = String.Empty
         Public Property StaffTypeCd As String
         Public Property Status As String
     End Class

@@ -96,9 +96,13 @@ Namespace Control
             MyBase.OnCellBeginEdit(e)
         End Sub
 
+        ''' <summary>The program's grid look. Hidden columns take no share of a filled width (Mono's grid gives them one).</summary>
         Public Sub SetGridStyle()
             ColumnHeadersDefaultCellStyle.Font = New Font(ColumnHeadersDefaultCellStyle.Font, FontStyle.Bold)
             BorderStyle = Windows.Forms.BorderStyle.FixedSingle
+            For Each column As DataGridViewColumn In Columns.Cast(Of DataGridViewColumn)().Where(Function(c) Not c.Visible)
+                column.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+            Next
         End Sub
     End Class
 

@@ -34,6 +34,44 @@ Namespace [Interface].BusinessEntities
             item = Matches(filter).FirstOrDefault()
         End Sub
 
+        ''' <summary>
+        ''' A value set through an item's property descriptor, as a bound grid sets it, raises
+        ''' ItemChanged for that item, as .NET's BindingSource does for its current item.
+        ''' </summary>
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            MyBase.InsertItem(index, item)
+            Watch(item, True)
+        End Sub
+
+        Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As T)
+            Watch(Me(index), False)
+            MyBase.SetItem(index, item)
+            Watch(item, True)
+        End Sub
+
+        Protected Overrides Sub RemoveItem(ByVal index As Integer)
+            Watch(Me(index), False)
+            MyBase.RemoveItem(index)
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            For Each item As T In Items
+                Watch(item, False)
+            Next
+            MyBase.ClearItems()
+        End Sub
+
+        Private Sub Watch(ByVal item As T, ByVal watched As Boolean)
+            If item Is Nothing Then Return
+            For Each prop As PropertyDescriptor In TypeDescriptor.GetProperties(GetType(T))
+                If watched Then prop.AddValueChanged(item, AddressOf OnItemValueChanged) Else prop.RemoveValueChanged(item, AddressOf OnItemValueChanged)
+            Next
+        End Sub
+
+        Private Sub OnItemValueChanged(ByVal sender As Object, ByVal e As EventArgs)
+            OnListChanged(New ListChangedEventArgs(ListChangedType.ItemChanged, IndexOf(CType(sender, T))))
+        End Sub
+
         Public Function ToArray() As T()
             Return Items.ToArray()
         End Function

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Control
 Imports TALMEBEX.OperationController.Interface.BusinessEntities

@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Reflection
 Imports Microsoft.Practices.CompositeUI.EventBroker
 Imports TALMEBEX.ErrorMessageController.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Control

@@ -40,6 +40,8 @@ Public Class StaffCompetencyScreenTests
         Assert.Equal("Registered Nurse", Find(Of Label)(view, "lblStaffTypeValue").Text)
         Assert.Equal({"Registered Nurse|IV Therapy|3", "Registered Nurse|Wound Care|4", "Licensed Practical Nurse|Vital Signs|2"}, Rows(view))
         Assert.Equal("bjones", Grid(view).Rows(0).Cells("colUpdatedBy").Value)
+        Assert.Equal("Expert", Grid(view)(2, 0).FormattedValue)
+        Assert.InRange(Grid(view).Columns("colUpdatedBy").Width, 50, Grid(view).Width)
         Assert.Contains("&Save", _shell.MainToolStrip.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
         Assert.Contains(_shell.MainStatus.Items.Cast(Of ToolStripItem)(), Function(i) i.Text.StartsWith("The system will be down"))
     End Sub

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Interface.Services
 Imports TALMEBEX.Infrastructure.Library.EntityTranslators

@@ -1,5 +1,3 @@
-Imports System.Globalization
-
 Namespace Control
 
     ''' <summary>A grid column whose cells show a date and edit it with a WICDateTimePicker.</summary>

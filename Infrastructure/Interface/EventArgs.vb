@@ -11,10 +11,4 @@ Namespace [Interface]
         Public Property Data As T
     End Class
 
-    ''' <summary>A user's rights on one view.</summary>
-    Public Interface IUnitAccess
-        Function CanExecute() As Boolean
-        Function CanAdd() As Boolean
-    End Interface
-
 End Namespace

@@ -3,7 +3,6 @@
 Namespace Microsoft.Practices.CompositeUI.EventBroker
 
     Public Enum ThreadOption
-        Publisher
         UserInterface
     End Enum
 

@@ -1,10 +1,6 @@
 ' Stand-in for the program's back-end servers and for the other modules' services: every answer
 ' comes from one XML data file, TALMEBEX.data.xml, held in memory; saves change that memory copy.
 ' Sign-in is a plain stand-in with no password, and the report renderer only writes to standard output.
-Imports System.IO
-Imports System.Reflection
-Imports System.Security.Principal
-Imports System.Threading
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports TALMEBEX.CodeController.Interface.Services
 Imports TALMEBEX.ErrorMessageController.Interface.BusinessEntities

@@ -76,12 +76,15 @@ Public Class StaffCompetencyScreenTests
     End Sub
 
     <Fact>
-    Public Sub RowsOfAnotherStaffTypeAreReadOnly()
+    Public Sub RowsOfAnotherStaffTypeAreReadOnlyAndCannotBeRemoved()
         _shell = StartShell("asmith")
 
         Dim view As OPStaffCompetency = OpenStaffCompetency(_shell)
 
         Assert.Equal({False, False, True}, Grid(view).Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.ReadOnly))
+        Assert.True(Find(Of Button)(view, "btnRemoveRow").Enabled)
+        Grid(view).CurrentCell = Grid(view)(0, 2)
+        Assert.False(Find(Of Button)(view, "btnRemoveRow").Enabled)
     End Sub
 
     <Fact>

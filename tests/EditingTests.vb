@@ -81,6 +81,31 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub EnteringAndLeavingTheLevelCellKeepsTheLevelAndPickingChangesIt()
+        Assert.Equal("Expert", CType(EditCell(_view, 2, 0), ComboBox).Text)
+        EditCell(_view, 4, 0)
+
+        Assert.Equal("Registered Nurse|IV Therapy|3", Rows(_view)(0))
+        Assert.Empty(Messages(_shell))
+        Assert.False(CType(Grid(_view).Rows(0).DataBoundItem, cStaffCompetency).isChanged)
+
+        Pick(_view, 2, 0, 1)
+        Assert.Equal("Registered Nurse|IV Therapy|1", Rows(_view)(0))
+    End Sub
+
+    <Fact>
+    Public Sub EnteringAndLeavingTheDateCellKeepsTheStoredDateAndCloseAsksNothing()
+        Dim stored As cStaffCompetency = CType(Grid(_view).Rows(0).DataBoundItem, cStaffCompetency)
+        Dim storedDate As String = stored.CompetencyTrackingDt.Value.ToString("o")
+        EditCell(_view, 3, 0)
+        EditCell(_view, 4, 0)
+
+        Assert.Equal(storedDate, stored.CompetencyTrackingDt.Value.ToString("o"))
+        Assert.Empty(Answer(DialogResult.Cancel, Sub() _shell.CloseCommand.PerformClick()))
+        Assert.Empty(_shell.MainWorkspace.Controls.OfType(Of OPStaffCompetency)())
+    End Sub
+
+    <Fact>
     Public Sub AnInactiveLevelFallsBackToTheFirstEntry()
         Dim levels As ComboBox = CType(EditCell(_view, 2, 1), ComboBox)
 

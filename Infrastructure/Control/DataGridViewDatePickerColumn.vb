@@ -28,6 +28,9 @@ Namespace Control
             End Get
         End Property
 
+        ''' <summary>The picker's formatted date when this cell set it up for editing.</summary>
+        Private _setUpValue As Object
+
         Private ReadOnly Property Format As String
             Get
                 Return CType(OwningColumn, DataGridViewDatePickerColumn).CustomFormat
@@ -39,7 +42,12 @@ Namespace Control
             Return String.Empty
         End Function
 
+        ''' <summary>
+        ''' An edited date is read back as local time. A date left as the picker was set up keeps its stored
+        ''' value, as .NET writes back only a cell the user changed; Mono's grid writes back every edit.
+        ''' </summary>
         Public Overrides Function ParseFormattedValue(ByVal formattedValue As Object, ByVal cellStyle As DataGridViewCellStyle, ByVal formattedValueTypeConverter As TypeConverter, ByVal valueTypeConverter As TypeConverter) As Object
+            If IsInEditMode AndAlso Equals(formattedValue, _setUpValue) Then Return Value
             If String.IsNullOrEmpty(CStr(formattedValue)) Then Return Nothing
             Return New DateTimeOffset(Date.ParseExact(CStr(formattedValue), Format, CultureInfo.InvariantCulture))
         End Function
@@ -51,6 +59,7 @@ Namespace Control
             picker.CustomFormat = Format
             picker.ShowCheckBox = CType(OwningColumn, DataGridViewDatePickerColumn).CanBeNull
             picker.EditingControlFormattedValue = initialFormattedValue
+            _setUpValue = picker.EditingControlFormattedValue
         End Sub
 
     End Class

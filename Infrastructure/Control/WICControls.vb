@@ -82,6 +82,20 @@ Namespace Control
             MyBase.OnCellValueChanged(e)
         End Sub
 
+        ''' <summary>
+        ''' A combo cell's editor starts on the cell's own item (the first entry when the list lacks it)
+        ''' before EditingControlShowing is raised, as in .NET; Mono's starts where its list's position is.
+        ''' </summary>
+        Protected Overrides Sub OnEditingControlShowing(ByVal e As DataGridViewEditingControlShowingEventArgs)
+            Dim column As DataGridViewComboBoxColumn = TryCast(Columns(CurrentCell.ColumnIndex), DataGridViewComboBoxColumn)
+            Dim editor As ComboBox = TryCast(e.Control, ComboBox)
+            If column IsNot Nothing AndAlso editor IsNot Nothing AndAlso editor.Items.Count > 0 Then
+                Dim item As Object = FindItem(column, column.ValueMember, CurrentCell.Value)
+                editor.SelectedIndex = If(item Is Nothing, 0, Math.Max(0, editor.Items.IndexOf(item)))
+            End If
+            MyBase.OnEditingControlShowing(e)
+        End Sub
+
         Private Shared Function FindItem(ByVal column As DataGridViewComboBoxColumn, ByVal member As String, ByVal value As Object) As Object
             If column.DataSource Is Nothing OrElse value Is Nothing Then Return Nothing
             Return CType(column.DataSource, IEnumerable).Cast(Of Object)().FirstOrDefault(Function(item) Equals(MemberValue(item, member), value))

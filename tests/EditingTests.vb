@@ -2,6 +2,7 @@ Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Control
 Imports TALMEBEX.OperationController.Interface.BusinessEntities
 Imports TALMEBEX.Services
+Imports TALMEBEX.Services.Operations.BusinessObjects
 Imports TALMEBEX.Shell
 Imports TALMEBEX.Staff
 Imports TALMEBEX.Staff.Interface.BusinessEntities
@@ -11,6 +12,8 @@ Public Class EditingTests
     Implements IDisposable
 
     Private Shared ReadOnly CWhite As New Guid("00000000-0000-0000-0000-0000000000a3")
+    Private Shared ReadOnly D1 As New Guid("00000000-0000-0000-0000-0000000000d1")
+    Private Shared ReadOnly D2 As New Guid("00000000-0000-0000-0000-0000000000d2")
     Private ReadOnly _shell As ShellForm = StartShell("asmith")
     Private ReadOnly _view As OPStaffCompetency = OpenStaffCompetency(_shell)
 
@@ -78,6 +81,10 @@ Public Class EditingTests
         picker.Checked = False
         Grid(_view).EndEdit()
         Assert.Null(CType(Grid(_view).Rows(0).DataBoundItem, cStaffCompetency).CompetencyTrackingDt)
+
+        _shell.MainToolStrip.Items("Save").PerformClick()
+        Assert.Equal(New Date(2026, 5, 1), Stored(D2).CompetencyTrackingDt.Value.LocalDateTime)
+        Assert.Null(Stored(D1).CompetencyTrackingDt)
     End Sub
 
     <Fact>
@@ -91,6 +98,8 @@ Public Class EditingTests
 
         Pick(_view, 2, 0, 1)
         Assert.Equal("Registered Nurse|IV Therapy|1", Rows(_view)(0))
+        _shell.MainToolStrip.Items("Save").PerformClick()
+        Assert.Equal("1", Stored(D1).CompetencyLevelCd)
     End Sub
 
     <Fact>
@@ -124,7 +133,7 @@ Public Class EditingTests
         Assert.Equal({"Delete Confirmation: Are you sure you want to remove this Staff Competency record?"}, asked)
         Assert.Equal({"Registered Nurse|IV Therapy|3", "Licensed Practical Nurse|Vital Signs|2"}, Rows(_view))
         _shell.MainToolStrip.Items("Save").PerformClick()
-        Assert.DoesNotContain(New OperationProxy().GetStaff().StaffCompetencyList, Function(c) c.ID = New Guid("00000000-0000-0000-0000-0000000000d2"))
+        Assert.DoesNotContain(New OperationProxy().GetStaff().StaffCompetencyList, Function(c) c.ID = D2)
     End Sub
 
     <Fact>
@@ -140,6 +149,10 @@ Public Class EditingTests
         _shell.MainToolStrip.Items("Save").PerformClick()
         Assert.Equal(5, New OperationProxy().GetStaff().StaffCompetencyList.Length)
     End Sub
+
+    Private Shared Function Stored(ByVal id As Guid) As StaffCompetency
+        Return New OperationProxy().GetStaff().StaffCompetencyList.Single(Function(c) c.ID = id)
+    End Function
 
     Private Shared Function KeyPressHandled(ByVal box As TextBox, ByVal key As Char) As Boolean
         Dim e As New KeyPressEventArgs(key)

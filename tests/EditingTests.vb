@@ -1,8 +1,6 @@
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Control
 Imports TALMEBEX.OperationController.Interface.BusinessEntities
-Imports TALMEBEX.Services
-Imports TALMEBEX.Services.Operations.BusinessObjects
 Imports TALMEBEX.Shell
 Imports TALMEBEX.Staff
 Imports TALMEBEX.Staff.Interface.BusinessEntities
@@ -83,8 +81,8 @@ Public Class EditingTests
         Assert.Null(CType(Grid(_view).Rows(0).DataBoundItem, cStaffCompetency).CompetencyTrackingDt)
 
         _shell.MainToolStrip.Items("Save").PerformClick()
-        Assert.Equal(New Date(2026, 5, 1), Stored(D2).CompetencyTrackingDt.Value.LocalDateTime)
-        Assert.Null(Stored(D1).CompetencyTrackingDt)
+        Assert.Equal(New Date(2026, 5, 1), Stored().Single(Function(c) c.ID = D2).CompetencyTrackingDt.Value.LocalDateTime)
+        Assert.Null(Stored().Single(Function(c) c.ID = D1).CompetencyTrackingDt)
     End Sub
 
     <Fact>
@@ -99,7 +97,7 @@ Public Class EditingTests
         Pick(_view, 2, 0, 1)
         Assert.Equal("Registered Nurse|IV Therapy|1", Rows(_view)(0))
         _shell.MainToolStrip.Items("Save").PerformClick()
-        Assert.Equal("1", Stored(D1).CompetencyLevelCd)
+        Assert.Equal("1", Stored().Single(Function(c) c.ID = D1).CompetencyLevelCd)
     End Sub
 
     <Fact>
@@ -133,7 +131,7 @@ Public Class EditingTests
         Assert.Equal({"Delete Confirmation: Are you sure you want to remove this Staff Competency record?"}, asked)
         Assert.Equal({"Registered Nurse|IV Therapy|3", "Licensed Practical Nurse|Vital Signs|2"}, Rows(_view))
         _shell.MainToolStrip.Items("Save").PerformClick()
-        Assert.DoesNotContain(New OperationProxy().GetStaff().StaffCompetencyList, Function(c) c.ID = D2)
+        Assert.DoesNotContain(Stored(), Function(c) c.ID = D2)
     End Sub
 
     <Fact>
@@ -147,12 +145,8 @@ Public Class EditingTests
         Assert.True(Find(Of ComboBox)(_view, "cboUserId").Enabled)
         Assert.Empty(Messages(_shell))
         _shell.MainToolStrip.Items("Save").PerformClick()
-        Assert.Equal(5, New OperationProxy().GetStaff().StaffCompetencyList.Length)
+        Assert.Equal(5, Stored().Length)
     End Sub
-
-    Private Shared Function Stored(ByVal id As Guid) As StaffCompetency
-        Return New OperationProxy().GetStaff().StaffCompetencyList.Single(Function(c) c.ID = id)
-    End Function
 
     Private Shared Function KeyPressHandled(ByVal box As TextBox, ByVal key As Char) As Boolean
         Dim e As New KeyPressEventArgs(key)

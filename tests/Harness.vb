@@ -4,6 +4,7 @@ Imports TALMEBEX.Infrastructure.Control
 Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.Shell
 Imports TALMEBEX.Services
+Imports TALMEBEX.Services.Operations.BusinessObjects
 Imports TALMEBEX.Staff
 
 ''' <summary>Starts the program as its Main does, and finds, uses and answers what the user sees.</summary>
@@ -21,6 +22,11 @@ Public Module Harness
         shell.StaffCompetencyCommand.PerformClick()
         Application.DoEvents()
         Return shell.MainWorkspace.Controls.OfType(Of OPStaffCompetency)().Single()
+    End Function
+
+    ''' <summary>The competency rows the back end holds.</summary>
+    Public Function Stored() As StaffCompetency()
+        Return New OperationProxy().GetStaff().StaffCompetencyList
     End Function
 
     Public Function Find(Of T As Control)(ByVal view As Control, ByVal name As String) As T

@@ -1,4 +1,3 @@
-Imports TALMEBEX.Services
 Imports TALMEBEX.Services.Operations.BusinessObjects
 Imports TALMEBEX.Shell
 Imports TALMEBEX.Staff
@@ -15,10 +14,6 @@ Public Class SavePrintCloseTests
     Public Sub Dispose() Implements IDisposable.Dispose
         _shell.Dispose()
     End Sub
-
-    Private Shared Function Stored() As StaffCompetency()
-        Return New OperationProxy().GetStaff().StaffCompetencyList
-    End Function
 
     Private Sub ClickSave()
         _shell.MainToolStrip.Items("Save").PerformClick()

@@ -133,6 +133,7 @@ Public Sub refreshBindData() Implements IStaffCompetencyTracking.refreshBindData
     bsStaffCompetencyTracking.DataSource = _presenter.Data.cFilteredStaffCompetencyList
     FilterValues()
     readOnlyExistingItems()
+    btnRemoveRow.Enabled = Not Me.currentStaffCompetency Is Nothing AndAlso Me.currentStaffCompetency.StaffType = lblStaffTypeValue.Text AndAlso _btnSecurityAddEnabledStatus
 End Sub
 
 
@@ -227,7 +228,7 @@ Private Sub bsStaffCompetencyTracking_PositionChanged(ByVal sender As Object, By
     If Me.bsStaffCompetencyTracking.Position >= 0 AndAlso Not Me.bsStaffCompetencyTracking.Current Is Nothing Then
         Dim rowStaffType As String = _presenter.Item(Me.cboUserId.SelectedValue)
         Dim myCurrentStaffCompetency As cStaffCompetency = CType(Me.bsStaffCompetencyTracking.Current, cStaffCompetency)
-        btnRemoveRow.Enabled = myCurrentStaffCompetency.StaffType = rowStaffType
+        btnRemoveRow.Enabled = myCurrentStaffCompetency.StaffType = rowStaffType AndAlso _btnSecurityAddEnabledStatus
     End If
 
 End Sub
@@ -284,7 +285,9 @@ Private Sub btnRemoveRow_Click(ByVal sender As Object, ByVal e As System.EventAr
         Me.readOnlyExistingItems()
         Dim cStaffCompetency As cStaffCompetency = CType(Me.bsStaffCompetencyTracking.Current, cStaffCompetency)
         If Not cStaffCompetency Is Nothing Then
-            Me.btnRemoveRow.Enabled = (cStaffCompetency.StaffType = _presenter.Item(Me.cboUserId.SelectedValue))
+            Me.btnRemoveRow.Enabled = (cStaffCompetency.StaffType = _presenter.Item(Me.cboUserId.SelectedValue)) AndAlso _btnSecurityAddEnabledStatus
+        Else
+            Me.btnRemoveRow.Enabled = False
         End If
     End If
 End Sub
@@ -322,7 +325,7 @@ Private Sub grdCompetencyTracking_RowEnter(ByVal sender As System.Object, ByVal 
     ' While the current row is invalid, entering another row leaves the remove button as it
     ' is.
     If Me.grdCompetencyTracking.RowCount > 0 AndAlso e.RowIndex >= 0 AndAlso grdCompetencyTracking.RowValid Then
-        btnRemoveRow.Enabled = Not Me.grdCompetencyTracking.Rows(e.RowIndex).ReadOnly
+        btnRemoveRow.Enabled = Not Me.grdCompetencyTracking.Rows(e.RowIndex).ReadOnly AndAlso _btnSecurityAddEnabledStatus
     End If
 End Sub
 

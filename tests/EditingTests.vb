@@ -135,6 +135,18 @@ Public Class EditingTests
     End Sub
 
     <Fact>
+    Public Sub RemovingAnEmployeesLastRowLeavesNothingToRemove()
+        Find(Of ComboBox)(_view, "cboUserId").SelectedValue = CWhite
+
+        Answer(DialogResult.Yes, Sub() Find(Of Button)(_view, "btnRemoveRow").PerformClick())
+
+        Assert.Empty(Rows(_view))
+        Assert.False(Find(Of Button)(_view, "btnRemoveRow").Enabled)
+        _shell.MainToolStrip.Items("Save").PerformClick()
+        Assert.False(Find(Of Button)(_view, "btnRemoveRow").Enabled)
+    End Sub
+
+    <Fact>
     Public Sub RemovingTheInvalidNewRowMakesTheGridValidAgain()
         Find(Of Button)(_view, "btnAddRow").PerformClick()
 

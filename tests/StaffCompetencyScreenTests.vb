@@ -1,4 +1,6 @@
 Imports Microsoft.Practices.CompositeUI
+Imports TALMEBEX.Services
+Imports TALMEBEX.Services.Operations.BusinessObjects
 Imports TALMEBEX.Shell
 Imports TALMEBEX.Staff
 Imports TALMEBEX.UserController.Interface.BusinessEntities
@@ -57,6 +59,21 @@ Public Class StaffCompetencyScreenTests
 
         Assert.Equal(listEnabled, Find(Of ComboBox)(view, "cboUserId").Enabled)
         Assert.Equal(addEnabled, Find(Of Button)(view, "btnAddRow").Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub WithoutTheAddRightNoRowCanBeRemoved()
+        _shell = StartShell("cwhite")
+        Dim vitalSigns As New StaffCompetency With {.isNew = True, .Stfp_ID = CWhite, .ModifyStfpID = CWhite,
+            .Competency_ID = New Guid("00000000-0000-0000-0000-0000000000b5"), .CompetencyLevelCd = "2"}
+        Call New OperationProxy().SaveStaff(New StaffDatasetEntity With {.StaffCompetencyList = {vitalSigns}})
+        Dim view As OPStaffCompetency = OpenStaffCompetency(_shell)
+        Assert.False(Find(Of Button)(view, "btnRemoveRow").Enabled)
+
+        Grid(view).CurrentCell = Grid(view)(0, 1)
+
+        Assert.False(Grid(view).Rows(1).ReadOnly)
+        Assert.False(Find(Of Button)(view, "btnRemoveRow").Enabled)
     End Sub
 
     <Fact>

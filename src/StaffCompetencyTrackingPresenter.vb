@@ -448,15 +448,16 @@ Public Class StaffCompetencyTrackingPresenter
                 ' Translators are registered only around the two Translate calls and removed right
                 ' after, so each call uses the current staff ID, session ID and user names.
                 Dim wrappers As List(Of IEntityTranslator) = Me.RegisterEntityTranslators()
+                Try
+                    Dim dataSet As StaffDatasetEntity = _operationService.SaveStaff(_translator.Translate(Of StaffDatasetEntity)(_StaffDataSetEntity))
 
-                Dim dataSet As StaffDatasetEntity = _operationService.SaveStaff(_translator.Translate(Of StaffDatasetEntity)(_StaffDataSetEntity))
-
-                ' The dataset returned by the service replaces the edited one. It is also kept in
-                ' _currentEntity, so closing hands back the saved data rather than the pre-save
-                ' copy.
-                Me._StaffDataSetEntity = _translator.Translate(Of cStaffDataSetEntity)(dataSet)
-
-                Me.RemoveEntityTranslators(wrappers)
+                    ' The dataset returned by the service replaces the edited one. It is also kept in
+                    ' _currentEntity, so closing hands back the saved data rather than the pre-save
+                    ' copy.
+                    Me._StaffDataSetEntity = _translator.Translate(Of cStaffDataSetEntity)(dataSet)
+                Finally
+                    Me.RemoveEntityTranslators(wrappers)
+                End Try
 
                 _currentEntity = _StaffDataSetEntity
                 RebuildFilteredStaffCompetencyList()

@@ -45,7 +45,7 @@ Public Class ModuleController
     <EventSubscription("Staff Competency", Thread:=ThreadOption.UserInterface)> _
     Public Sub OnShowStaffCompetency(ByVal sender As Object, ByVal e As EventArgs(Of String))
         ' The event's data becomes the view name of the competency screen shown in MainWorkspace.
-        Dim view As OPStaffCompetency = Me.ShowViewInWorkspace(Of OPStaffCompetency)("MainWorkspace")
+        Dim view As OPStaffCompetency = Me.ShowViewInWorkspace(Of OPStaffCompetency)(Constants.WorkspaceNames.MainWorkspace)
         view.ViewName = e.Data
         WorkItem.SmartParts.Remove(view)
     End Sub

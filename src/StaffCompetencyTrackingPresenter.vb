@@ -309,8 +309,8 @@ Public Class StaffCompetencyTrackingPresenter
 
 #Region " Event Publications "
 
-    <EventPublication("StatusUpdate", PublicationScope.Global)> Public Event ShowStatusMessage As EventHandler(Of TALMEBEX.Infrastructure.Interface.EventArgs(Of String))
-    <EventPublication("ShowMessages", PublicationScope.Global)> Public Event SendMessages As EventHandler(Of TALMEBEX.Infrastructure.Interface.EventArgs(Of ClientList(Of cErrorMessage)))
+    <EventPublication(Constants.EventTopicNames.StatusUpdate, PublicationScope.Global)> Public Event ShowStatusMessage As EventHandler(Of TALMEBEX.Infrastructure.Interface.EventArgs(Of String))
+    <EventPublication(Constants.EventTopicNames.ShowMessages, PublicationScope.Global)> Public Event SendMessages As EventHandler(Of TALMEBEX.Infrastructure.Interface.EventArgs(Of ClientList(Of cErrorMessage)))
 #End Region
 
 #Region " Public Methods "
@@ -481,7 +481,7 @@ Public Class StaffCompetencyTrackingPresenter
     ''' changes, and Cancel returns False. The flag set by userDetailSelected is cleared whatever
     ''' the answer.
     ''' </summary>
-    <EventSubscription("Close", Thread:=ThreadOption.UserInterface), System.Security.Permissions.PrincipalPermission(Security.Permissions.SecurityAction.Demand)> _
+    <EventSubscription(Constants.EventTopicNames.Close, Thread:=ThreadOption.UserInterface), System.Security.Permissions.PrincipalPermission(Security.Permissions.SecurityAction.Demand)> _
     Protected Function CheckAndSave() As Boolean
         View.SetFocus()
         Dim rtn As Boolean = True
@@ -558,9 +558,9 @@ Public Class StaffCompetencyTrackingPresenter
             ' Prefers the last saved entity. If there was no save in this session, the live data
             ' is published under "UserDatasetEntity".
             If _currentEntity Is Nothing Then
-                WorkItem.State("UserDatasetEntity") = Me.Data
+                WorkItem.State(Constants.WorkItemStateNames.User_DatasetEntity) = Me.Data
             Else
-                WorkItem.State("UserDatasetEntity") = Me._currentEntity
+                WorkItem.State(Constants.WorkItemStateNames.User_DatasetEntity) = Me._currentEntity
             End If
             OnCloseView()
 
@@ -569,12 +569,12 @@ Public Class StaffCompetencyTrackingPresenter
 
     End Sub
 
-    <EventSubscription("CloseYourView", Thread:=ThreadOption.UserInterface), System.Security.Permissions.PrincipalPermission(Security.Permissions.SecurityAction.Demand)> _
+    <EventSubscription(Constants.EventTopicNames.CloseYourView, Thread:=ThreadOption.UserInterface), System.Security.Permissions.PrincipalPermission(Security.Permissions.SecurityAction.Demand)> _
     Public Sub OnCloseMyView(ByVal sender As Object, ByVal e As TALMEBEX.Infrastructure.Interface.EventArgs(Of Boolean))
         CloseMyView(e)
     End Sub
 
-    <EventSubscription("Close", Thread:=ThreadOption.UserInterface), System.Security.Permissions.PrincipalPermission(Security.Permissions.SecurityAction.Demand)> _
+    <EventSubscription(Constants.EventTopicNames.Close, Thread:=ThreadOption.UserInterface), System.Security.Permissions.PrincipalPermission(Security.Permissions.SecurityAction.Demand)> _
     Public Sub OnClose(ByVal sender As Object, ByVal e As TALMEBEX.Infrastructure.Interface.EventArgs(Of Boolean))
 
         CloseMyView(e)

@@ -239,15 +239,13 @@ Private Sub btnAddRow_Click(ByVal sender As Object, ByVal e As System.EventArgs)
     If grdCompetencyTracking.RowValid Then
         bsStaffCompetencyTracking.AddNew()
         btnRemoveRow.Enabled = True
-        ' Index 1 is the Skill column and index 0 below is Staff Type; both depend on the
-        ' designer's column order.
-        Me.grdCompetencyTracking.CurrentCell = Me.grdCompetencyTracking(1, Me.grdCompetencyTracking.CurrentCell.RowIndex)
+        Me.grdCompetencyTracking.CurrentCell = Me.grdCompetencyTracking(Me.colSkill.Index, Me.grdCompetencyTracking.CurrentCell.RowIndex)
         Me.grdCompetencyTracking.BeginEdit(True)
     End If
     ' -1 in RowEditing means no row is being edited.
     If Not Me.currentStaffCompetency Is Nothing AndAlso grdCompetencyTracking.RowEditing > -1 Then
         SetUI(currentStaffCompetency)
-        Me.grdCompetencyTracking.CurrentCell = Me.grdCompetencyTracking(0, Me.grdCompetencyTracking.CurrentCell.RowIndex)
+        Me.grdCompetencyTracking.CurrentCell = Me.grdCompetencyTracking(Me.colStaffType.Index, Me.grdCompetencyTracking.CurrentCell.RowIndex)
         Me.grdCompetencyTracking.Enabled = True
     End If
     readOnlyExistingItems()
@@ -339,7 +337,7 @@ Private Sub grdCompetencyTracking_EditingControlShowing(ByVal sender As Object, 
             ' Skill column. Only active competencies of the selected employee's staff type are
             ' offered. A blank entry is put first unless the first item already has an empty
             ' ID; an empty list gets no blank.
-            Case 1
+            Case Me.colSkill.Index
                 cmbo.DisplayMember = "Title"
                 cmbo.ValueMember = "Title"
                 Dim myList As New ClientList(Of cCompetencyType)
@@ -362,7 +360,7 @@ Private Sub grdCompetencyTracking_EditingControlShowing(ByVal sender As Object, 
             ' Level column. The selected code is read before bsLevel is switched to the active
             ' codes. A code whose status is "D" is not kept, and the first entry is selected
             ' instead.
-            Case 2
+            Case Me.colLevel.Index
                 Dim currentCode As cCode = CType(cmbo.SelectedItem, cCode)
                 Me.bsLevel.DataSource = _presenter.LevelActive.cCodeList
                 If currentCode.Status <> "D" Then

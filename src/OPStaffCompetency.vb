@@ -374,7 +374,7 @@ Private Sub grdCompetencyTracking_EditingControlShowing(ByVal sender As Object, 
         If Me.grdCompetencyTracking.CurrentCell.ColumnIndex = Me.colDay.Index Then
             ' Together with the 4-character limit on colDay, the Day # cell takes whole
             ' numbers only.
-            extBase.SetValueType(CType(grdCompetencyTracking.EditingControl, TextBox), AcceptedType.IntegerValue)
+            extBase.SetValueType(grdCompetencyTracking.EditingControl, AcceptedType.IntegerValue)
 
         End If
     End If

@@ -56,9 +56,7 @@ Public Class StaffCompetencyTrackingPresenter
 
         Dim securityService As TALMEBEX.SecurityController.Interface.Services.ISecurityService = WorkItem.Services.Get(Of TALMEBEX.SecurityController.Interface.Services.ISecurityService)(True)
 
-        Dim UnitAccess As IUnitAccess = securityService.GetUnitPermission("OP", viewName, LAID, ClinicID)
-
-        Return UnitAccess
+        Return securityService.GetUnitPermission("OP", viewName, LAID, ClinicID)
 
 
     End Function
@@ -326,47 +324,43 @@ Public Class StaffCompetencyTrackingPresenter
         Dim userNameList As Dictionary(Of Guid, String) = UserNames
         Dim rtn As New List(Of IEntityTranslator)
 
-        Dim _translatorSvc As IEntityTranslatorService = _translator
         Dim item As IEntityTranslator
 
         item = New StaffCompetencyTranslator(staffId, userNameList)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         item = New StaffCredentialTranslator(staffId, userNameList)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         item = New StaffDatasetTranslator(currentSessionId)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         item = New StaffNonStateTrainingTranslator(staffId, userNameList)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         item = New StaffStateTrainingTranslator(staffId, userNameList)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         item = New TimeStudyActivityTranslator(staffId, userNameList)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         item = New TimeStudyStaffDatasetTranslator(currentSessionId)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         item = New TimeStudyStaffTranslator(staffId, userNameList)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         item = New TimeStudyTranslator(staffId, userNameList)
-        rtn.Add(CType(item, IEntityTranslator))
-        _translatorSvc.RegisterEntityTranslator(item)
-
-
-        _translatorSvc = Nothing
+        rtn.Add(item)
+        _translator.RegisterEntityTranslator(item)
 
         Return rtn
     End Function
@@ -378,7 +372,6 @@ Public Class StaffCompetencyTrackingPresenter
     Private Sub RemoveEntityTranslators(ByVal translators As List(Of IEntityTranslator))
         For Each item As IEntityTranslator In translators
             _translator.RemoveEntityTranslator(item)
-            item = Nothing
         Next
     End Sub
 
@@ -407,9 +400,7 @@ Public Class StaffCompetencyTrackingPresenter
     End Sub
 
     Public Function CreateStaffCompetency(ByVal staffTypeCd As String, ByVal staffTypeValue As String, ByVal userId As String, ByVal stfpID As Guid) As cStaffCompetency
-        Dim item As New cStaffCompetency(staffTypeCd, staffTypeValue, userId, stfpID)
-
-        Return item
+        Return New cStaffCompetency(staffTypeCd, staffTypeValue, userId, stfpID)
     End Function
 
     ''' <summary>
@@ -485,9 +476,7 @@ Public Class StaffCompetencyTrackingPresenter
     Protected Function CheckAndSave() As Boolean
         View.SetFocus()
         Dim rtn As Boolean = True
-        Dim saveNeeded As Boolean = False
-        saveNeeded = False
-        saveNeeded = Data.CheckIfSaveNeeded
+        Dim saveNeeded As Boolean = Data.CheckIfSaveNeeded
 
         If saveNeeded = True Then
             Dim result As DialogResult
@@ -597,7 +586,6 @@ Public Class StaffCompetencyTrackingPresenter
     ''' </summary>
     Public Sub ClearMessages()
         Dim _messages As New ClientList(Of cErrorMessage)()
-        _messages.Clear()
         If _strErrorMsg IsNot Nothing Then
             _strErrorMsg.Length = 0
 
@@ -625,7 +613,6 @@ Public Class StaffCompetencyTrackingPresenter
     Public Function Validate(ByVal staffCompetency As cStaffCompetency) As Boolean
         Dim _errorService As TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService = WorkItem.Services.[Get](Of TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService)(True)
         Dim _messages As New ClientList(Of cErrorMessage)()
-        _messages.Clear()
         _strErrorMsg = New StringBuilder()
 
         Dim results As Microsoft.Practices.EnterpriseLibrary.Validation.ValidationResults = Microsoft.Practices.EnterpriseLibrary.Validation.Validation.Validate(Of cStaffCompetency)(staffCompetency)

@@ -135,11 +135,10 @@ Public Class TimeStudyStaffTranslator
 
         result.ContactNr = value.ContactNr
         'Convert back to UTC 
-        Dim utcDate As DateTimeOffset = value.TimeStudyDtAsSaved
         ' If the saved UTC value, shown in local time, still equals the screen value, the date was
         ' not edited and the saved value goes back. Example: saved 14:00 UTC shows as 16:00 at
         ' UTC+2; if it is still 16:00, 14:00 UTC is sent.
-        If utcDate.ToLocalTime.Equals(value.TimeStudyDt) Then
+        If value.TimeStudyDtAsSaved.ToLocalTime.Equals(value.TimeStudyDt) Then
             result.TimeStudyDt = value.TimeStudyDtAsSaved
         Else
             result.TimeStudyDt = value.TimeStudyDt

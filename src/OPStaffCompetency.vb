@@ -48,7 +48,7 @@ Protected Overrides Sub OnShown(e As System.EventArgs)
     MyBase.OnShown(e)
     Dim myUnitAccess As IUnitAccess
     ' First Employee Dropdown
-    myUnitAccess = _presenter.Setsecurity("Staff Competency - Clinic Supervisor")
+    myUnitAccess = _presenter.GetUnitAccess("Staff Competency - Clinic Supervisor")
     If Not myUnitAccess Is Nothing Then
         cboUserId.Enabled = myUnitAccess.CanExecute()
         _cboUserSecurityEnabledStatus = myUnitAccess.CanExecute()
@@ -57,7 +57,7 @@ Protected Overrides Sub OnShown(e As System.EventArgs)
         End If
     End If
 
-    myUnitAccess = _presenter.Setsecurity("Staff Competency")
+    myUnitAccess = _presenter.GetUnitAccess("Staff Competency")
     If Not myUnitAccess Is Nothing Then
         btnAddRow.Enabled = myUnitAccess.CanAdd()
         _btnSecurityAddEnabledStatus = myUnitAccess.CanAdd()
@@ -67,9 +67,9 @@ Protected Overrides Sub OnShown(e As System.EventArgs)
     ' employee.
     btnAddRow.Enabled = lblStaffTypeValue.Text <> "" AndAlso _btnSecurityAddEnabledStatus
     If Not Me.currentStaffCompetency Is Nothing Then
-        Dim rowStaffType As String = _presenter.Item(_presenter.StfpID)
+        Dim employeeStaffType As String = _presenter.Item(_presenter.StfpID)
         ' Removal needs the add right and a current row of the loaded employee's staff type.
-        btnRemoveRow.Enabled = rowStaffType = currentStaffCompetency.StaffType AndAlso _btnSecurityAddEnabledStatus
+        btnRemoveRow.Enabled = employeeStaffType = currentStaffCompetency.StaffType AndAlso _btnSecurityAddEnabledStatus
     Else
         btnRemoveRow.Enabled = False
     End If
@@ -81,11 +81,11 @@ End Sub
 ''' </summary>
 Public ReadOnly Property currentStaffCompetency() As cStaffCompetency
     Get
-        Dim cStaffCompetency As cStaffCompetency = Nothing
+        Dim staffCompetency As cStaffCompetency = Nothing
         If Not Me.bsStaffCompetencyTracking Is Nothing AndAlso Not Me.bsStaffCompetencyTracking.Current Is Nothing Then
-            cStaffCompetency = CType(Me.bsStaffCompetencyTracking.Current, cStaffCompetency)
+            staffCompetency = CType(Me.bsStaffCompetencyTracking.Current, cStaffCompetency)
         End If
-        Return cStaffCompetency
+        Return staffCompetency
     End Get
 End Property
 
@@ -184,13 +184,13 @@ Private Sub LoadUsers()
 End Sub
 
 Private Sub readOnlyExistingItems()
-    Dim rowStaffType As String
+    Dim employeeStaffType As String
     If Me.grdCompetencyTracking.RowCount > 0 AndAlso _presenter.Data.cFilteredStaffCompetencyList.Count > 0 Then
         For Each row As DataGridViewRow In grdCompetencyTracking.Rows
-            rowStaffType = _presenter.Item(Me.cboUserId.SelectedValue)
+            employeeStaffType = _presenter.Item(Me.cboUserId.SelectedValue)
             ' A row is editable only when its Staff Type text equals the selected employee's
             ' staff type. The Staff Type column itself stays read-only.
-            row.ReadOnly = Not (row.Cells(Me.colStaffType.Name).Value.ToString() = rowStaffType)
+            row.ReadOnly = Not (row.Cells(Me.colStaffType.Name).Value.ToString() = employeeStaffType)
         Next
         colStaffType.ReadOnly = True
     End If
@@ -226,9 +226,9 @@ Private Sub bsStaffCompetencyTracking_PositionChanged(ByVal sender As Object, By
     ' Mono's currency manager reports a new, filled list at position -1 before it moves to the
     ' first row, and Current throws there.
     If Me.bsStaffCompetencyTracking.Position >= 0 AndAlso Not Me.bsStaffCompetencyTracking.Current Is Nothing Then
-        Dim rowStaffType As String = _presenter.Item(Me.cboUserId.SelectedValue)
+        Dim employeeStaffType As String = _presenter.Item(Me.cboUserId.SelectedValue)
         Dim myCurrentStaffCompetency As cStaffCompetency = CType(Me.bsStaffCompetencyTracking.Current, cStaffCompetency)
-        btnRemoveRow.Enabled = myCurrentStaffCompetency.StaffType = rowStaffType AndAlso _btnSecurityAddEnabledStatus
+        btnRemoveRow.Enabled = myCurrentStaffCompetency.StaffType = employeeStaffType AndAlso _btnSecurityAddEnabledStatus
     End If
 
 End Sub
@@ -281,9 +281,9 @@ Private Sub btnRemoveRow_Click(ByVal sender As Object, ByVal e As System.EventAr
             _presenter.ClearMessages()
         End If
         Me.readOnlyExistingItems()
-        Dim cStaffCompetency As cStaffCompetency = CType(Me.bsStaffCompetencyTracking.Current, cStaffCompetency)
-        If Not cStaffCompetency Is Nothing Then
-            Me.btnRemoveRow.Enabled = (cStaffCompetency.StaffType = _presenter.Item(Me.cboUserId.SelectedValue)) AndAlso _btnSecurityAddEnabledStatus
+        Dim staffCompetency As cStaffCompetency = CType(Me.bsStaffCompetencyTracking.Current, cStaffCompetency)
+        If Not staffCompetency Is Nothing Then
+            Me.btnRemoveRow.Enabled = (staffCompetency.StaffType = _presenter.Item(Me.cboUserId.SelectedValue)) AndAlso _btnSecurityAddEnabledStatus
         Else
             Me.btnRemoveRow.Enabled = False
         End If

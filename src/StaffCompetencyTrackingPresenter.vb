@@ -17,7 +17,7 @@ Imports TALMEBEX.CodeController.Interface.Services
 Imports TALMEBEX.UserController.Interface.Services
 Imports TALMEBEX.ErrorMessageController.Interface.Services
 Imports TALMEBEX.LoginController.Interface.Services
-Imports TALMEBEX.UIOutPutController.Interface.Services
+Imports TALMEBEX.UIOutputController.Interface.Services
 
 Imports TALMEBEX.OperationController.Interface.Services
 Imports TALMEBEX.OperationController.Interface.BusinessEntities
@@ -52,7 +52,7 @@ Public Class StaffCompetencyTrackingPresenter
     ''' Permissions are asked for under "OP" for the given view, scoped to the user's LAID and
     ''' clinic.
     ''' </summary>
-    Public Function Setsecurity(ByVal viewName As String) As IUnitAccess
+    Public Function GetUnitAccess(ByVal viewName As String) As IUnitAccess
 
         Dim securityService As TALMEBEX.SecurityController.Interface.Services.ISecurityService = WorkItem.Services.Get(Of TALMEBEX.SecurityController.Interface.Services.ISecurityService)(True)
 
@@ -203,9 +203,9 @@ Public Class StaffCompetencyTrackingPresenter
     End Property
 
 
-    Private ReadOnly Property staffCompetencyType(ByVal competenctID As Guid) As cCompetencyType
+    Private ReadOnly Property staffCompetencyType(ByVal competencyID As Guid) As cCompetencyType
         Get
-            Return _opControllerService.GetCompetency(competenctID)
+            Return _opControllerService.GetCompetency(competencyID)
 
         End Get
     End Property
@@ -289,9 +289,9 @@ Public Class StaffCompetencyTrackingPresenter
             Dim user As cStaffPerson = _userService.GetUserNameByStaffPersonID(item.ModifyStfpID)
             item.UpdateBy = user.UserID
             ' The staff type comes from the competency type, not from the row, and uses code list
-            ' 136 like the StaffType property.
-            Dim clinicCd As String = staffCompetencyType(item.Competency_ID).StaffTypeCd
-            item.StaffType = _codeService.GetCodeDescription(136, clinicCd)
+            ' 136 like the Item property.
+            Dim staffTypeCd As String = staffCompetencyType(item.Competency_ID).StaffTypeCd
+            item.StaffType = _codeService.GetCodeDescription(136, staffTypeCd)
             item.Skills = staffCompetencyType(item.Competency_ID).Title
 
             If Me.StfpID = item.Stfp_ID Then
@@ -483,8 +483,8 @@ Public Class StaffCompetencyTrackingPresenter
 
             ' Passing True makes the WorkItem throw when the service is not registered, instead of
             ' returning Nothing.
-            Dim _errorService As TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService = WorkItem.Services.[Get](Of TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService)(True)
-            Dim errMsg As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = _errorService.GetErrorMessage(9041)
+            Dim errorService As TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService = WorkItem.Services.[Get](Of TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService)(True)
+            Dim errMsg As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorService.GetErrorMessage(9041)
             result = MessageBox.Show(errMsg.PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
 
             If result = Windows.Forms.DialogResult.Yes Then
@@ -573,8 +573,8 @@ Public Class StaffCompetencyTrackingPresenter
     ''' save, the user chose No, or the save succeeded.
     ''' </summary>
     Public Sub generateReport(ByVal UIOutputKey As Byte, ByVal Parameters As Hashtable)
-        Dim saveCanceled As Boolean = CheckAndSave()
-        If saveCanceled = True Then
+        Dim canProceed As Boolean = CheckAndSave()
+        If canProceed = True Then
             _uiOutputController.PrintUIOutput(UIOutputKey, Parameters)
         End If
 
@@ -585,12 +585,12 @@ Public Class StaffCompetencyTrackingPresenter
     ''' Clears the displayed messages and empties _strErrorMsg, which lets Save run again.
     ''' </summary>
     Public Sub ClearMessages()
-        Dim _messages As New ClientList(Of cErrorMessage)()
+        Dim messages As New ClientList(Of cErrorMessage)()
         If _strErrorMsg IsNot Nothing Then
             _strErrorMsg.Length = 0
 
         End If
-        RaiseEvent SendMessages(Me, New TALMEBEX.Infrastructure.Interface.EventArgs(Of ClientList(Of cErrorMessage))(_messages))
+        RaiseEvent SendMessages(Me, New TALMEBEX.Infrastructure.Interface.EventArgs(Of ClientList(Of cErrorMessage))(messages))
     End Sub
 
     ''' <summary>
@@ -598,8 +598,8 @@ Public Class StaffCompetencyTrackingPresenter
     ''' counts as No.
     ''' </summary>
     Public Function GetDeleteConfirmation(ByVal typeDisplayName As String) As Boolean
-        Dim _errorService As TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService = WorkItem.Services.[Get](Of TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService)()
-        Dim errMsg As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = _errorService.GetErrorMessage(9040)
+        Dim errorService As TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService = WorkItem.Services.[Get](Of TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService)()
+        Dim errMsg As TALMEBEX.ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorService.GetErrorMessage(9040)
         errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, typeDisplayName)
         Dim result As DialogResult = MessageBox.Show(errMsg.PublicErrorDc, "Delete Confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         Return result.Equals(System.Windows.Forms.DialogResult.Yes)
@@ -611,24 +611,24 @@ Public Class StaffCompetencyTrackingPresenter
     ''' becomes the gate that Save checks.
     ''' </summary>
     Public Function Validate(ByVal staffCompetency As cStaffCompetency) As Boolean
-        Dim _errorService As TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService = WorkItem.Services.[Get](Of TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService)(True)
-        Dim _messages As New ClientList(Of cErrorMessage)()
+        Dim errorService As TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService = WorkItem.Services.[Get](Of TALMEBEX.ErrorMessageController.Interface.Services.IErrorMessageService)(True)
+        Dim messages As New ClientList(Of cErrorMessage)()
         _strErrorMsg = New StringBuilder()
 
         Dim results As Microsoft.Practices.EnterpriseLibrary.Validation.ValidationResults = Microsoft.Practices.EnterpriseLibrary.Validation.Validation.Validate(Of cStaffCompetency)(staffCompetency)
 
         For Each result As WICValidationResult In results
-            Dim errMsg As cErrorMessage = _errorService.GetErrorMessage(Convert.ToInt32(result.Message))
+            Dim errMsg As cErrorMessage = errorService.GetErrorMessage(Convert.ToInt32(result.Message))
             errMsg.PublicErrorDc = String.Format(errMsg.PublicErrorDc, result.Parameters)
             _strErrorMsg.Append(errMsg.PublicErrorDc + ControlChars.NewLine)
-            _messages.Add(errMsg)
+            messages.Add(errMsg)
         Next
 
         ' Raised even when there are no errors, so an empty list clears messages left from an
         ' earlier check.
-        RaiseEvent SendMessages(Me, New TALMEBEX.Infrastructure.Interface.EventArgs(Of ClientList(Of cErrorMessage))(_messages))
+        RaiseEvent SendMessages(Me, New TALMEBEX.Infrastructure.Interface.EventArgs(Of ClientList(Of cErrorMessage))(messages))
 
-        Return _messages.Count = 0
+        Return messages.Count = 0
     End Function
 
 #End Region

@@ -7,7 +7,7 @@ Imports TALMEBEX.Services.Operations.BusinessObjects
 Imports TALMEBEX.Staff.EntityTranslators
 Imports TALMEBEX.Staff.Interface.BusinessEntities
 
-''' <summary>Job 10: every record type both ways through the translator service, as the presenter registers them.</summary>
+''' <summary>Every record type both ways through the translator service, as the presenter registers them.</summary>
 Public Class TranslatorTests
 
     Private Shared ReadOnly Staff As Guid = Guid.NewGuid()
